@@ -279,6 +279,28 @@ Public Class PO_I
     End Get
   End Property
 
+  '备注
+
+  Public Property Remark As String
+    Set(value As String)
+      Me("Remark") = value
+    End Set
+    Get
+      Return Me("Remark")
+    End Get
+  End Property
+
+  '人员
+
+  Public Property UserID As String
+    Set(value As String)
+      Me("UserID") = value
+    End Set
+    Get
+      Return Me("UserID")
+    End Get
+  End Property
+
   '门店
 
   Public Property StoreID As String

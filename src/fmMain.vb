@@ -438,7 +438,7 @@ writeFG_Err:
         Resume Next
     End Sub
     ''' <summary>
-    ''' Returns True once the data folder holds no *.Work file. It scans up to four times, pausing
+    ''' Returns True once the data folder holds no *.work file. It scans up to four times, pausing
     ''' after each scan that finds one, and returns False if the files are still there after the
     ''' fourth scan.
     ''' </summary>
@@ -454,7 +454,7 @@ writeFG_Err:
 LOOP1:
         larList.Clear()
         liLoop = liLoop + 1
-        For Each foundFile As String In Directory.GetFiles(mDataPath, "*.Work")
+        For Each foundFile As String In Directory.GetFiles(mDataPath, "*.work")
             lsFile = foundFile
             larList.Add(lsFile)
         Next foundFile
@@ -693,11 +693,9 @@ Timer1_Tick_Err:
                 Task.Factory.StartNew(Sub() Me.DoMELRITECFile(lsTmpFile))
             Next
         End If
-        On Error Resume Next
         Exit Sub
 DoMELRITECJobs_Err:
         ErrorSave("DoMELRITECJobs", "")
-        Resume Next
         Exit Sub
     End Sub
 
@@ -713,7 +711,7 @@ DoMELRITECJobs_Err:
         larList = New List(Of String)
         larList.Clear()
 
-        For Each foundFile As String In Directory.GetFiles(mDataPath, "U*.Wait")
+        For Each foundFile As String In Directory.GetFiles(mDataPath, "U*.wait")
             lsFile = foundFile
             larList.Add(lsFile)
         Next foundFile
@@ -727,11 +725,9 @@ DoMELRITECJobs_Err:
                 Task.Factory.StartNew(Sub() Me.DoMELRITECFile(lsTmpFile))
             Next
         End If
-        On Error Resume Next
         Exit Sub
 DoWaitJobs_Err:
         ErrorSave("DoWaitJobs", "")
-        Resume Next
         Exit Sub
     End Sub
     ''' <summary>
@@ -955,12 +951,12 @@ Do_MELRITEC_Run1_GetPO_Err:
         Dim iniDir As String = Application.StartupPath
 
         OpenFileDialog1.InitialDirectory = iniDir
-        OpenFileDialog1.Filter = "Log/Err files |*.log;*.Err;*.txt|Text files (*.txt)|*.txt|All files (*.*)|*.*"
+        OpenFileDialog1.Filter = "Log/Err files |*.log;*.err;*.txt|Text files (*.txt)|*.txt|All files (*.*)|*.*"
         OpenFileDialog1.FilterIndex = 1
         OpenFileDialog1.FileName = ""
         Dim info As New ProcessStartInfo()
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            System.Diagnostics.Process.Start(OpenFileDialog1.FileName)
+            OpenTxtFile(OpenFileDialog1.FileName)
         End If
         On Error Resume Next
         Exit Sub
