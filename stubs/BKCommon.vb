@@ -97,9 +97,8 @@ Namespace BKCommon
       Return CDate(pValue)
     End Function
 
-    'SQL字串; pbNull: 空字串為 Null
-    Public Function QuotStr(ByVal psText As String, ByVal pbNull As Boolean) As String
-      If pbNull And psText = "" Then Return "Null"
+    'SQL字串
+    Public Function QuotStr(ByVal psText As String, ByVal pbFlag As Boolean) As String
       Return "'" & Replace(psText, "'", "''") & "'"
     End Function
 
