@@ -134,7 +134,7 @@ Namespace BKCommon
 
     '以系統的開啟程式 (xdg-open) 開檔; Mono 的 Process.Start(檔名) 不開文件
     Public Sub OpenTxtFile(ByVal psFile As String)
-      Process.Start("xdg-open", """" & psFile & """")
+      Process.Start("xdg-open", """" & psFile.Replace("\"c, Path.DirectorySeparatorChar) & """")
     End Sub
 
     '由INI [FTP] 的主機下載程式, 取代程式目錄中的同名檔(不分大小寫), 舊檔留為 .bak

@@ -88,13 +88,14 @@ Public Class ServiceTests
     End Using
   End Sub
 
+  ''' <summary>Timer1 can miss the second :00, so the retry may come at the minute after.</summary>
   <Fact>
   Public Sub WaitingOrderIsRetriedAtTheMinute()
     Dim name = "U" & Guid.NewGuid.ToString("N")
     Using p = Started()
       File.WriteAllText(Path.Combine(p.Dir, "Data", name & ".wait"), Order(name, "takeout", "143005", "F1|牛肉麵|150|1|150|||"))
       File.WriteAllText(Path.Combine(p.Dir, "Data", "X" & name & ".wait"), Order("X" & name, "takeout", "143005", "F1|牛肉麵|150|1|150|||"))
-      Assert.True(Program.PumpUntil(Function() File.Exists(Path.Combine(DayFolder, name & ".json")), 65))
+      Assert.True(Program.PumpUntil(Function() File.Exists(Path.Combine(DayFolder, name & ".json")), 125))
       Assert.Contains("DoWaitjobs Data/" & name & ".wait", p.Rows())
       Assert.Equal({name}, p.Query("select OrderNo from PO_H"))
       Assert.True(File.Exists(Path.Combine(p.Dir, "Data", "X" & name & ".wait")))
@@ -152,17 +153,39 @@ Public Class ServiceTests
     End Using
   End Sub
 
-  ''' <summary>The day's log (the date) and error file (the clock) when they are not there.</summary>
+  ''' <summary>
+  ''' The day's log (the date) and error file (the clock): a recording xdg-open, put first on PATH,
+  ''' gets the file when it is there; the message bar tells when it is not.
+  ''' </summary>
   <Theory>
-  <InlineData("lblDate", ".log")>
-  <InlineData("lblMode", ".err")>
-  Public Sub DoubleClickTellsOfAMissingLogFile(ByVal label As String, ByVal extension As String)
-    Using p As New Program
-      Dim file = If(extension = ".log", gLOGFile, gERRFile)
-      IO.File.Delete(file)
-      p.Raise(label, "OnDoubleClick")
-      Assert.Equal("沒找到檔案:" & Program.AppPath & "\Log\" & Format(Date.Today, "yyyyMMdd") & extension, p.Ctl(Of Label)("lblMsg").Text)
-    End Using
+  <InlineData("lblDate", ".log", True)>
+  <InlineData("lblMode", ".err", True)>
+  <InlineData("lblDate", ".log", False)>
+  <InlineData("lblMode", ".err", False)>
+  Public Sub DoubleClickOpensTheDaysLogFile(ByVal label As String, ByVal extension As String, ByVal present As Boolean)
+    Dim opener = Path.Combine(Path.GetTempPath(), "opener" & Guid.NewGuid.ToString("N"))
+    Dim opened = Path.Combine(opener, "opened")
+    Dim searchPath = Environment.GetEnvironmentVariable("PATH")
+    Directory.CreateDirectory(opener)
+    File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
+    Process.Start("chmod", "+x " & Path.Combine(opener, "xdg-open")).WaitForExit()
+    Environment.SetEnvironmentVariable("PATH", opener & ":" & searchPath)
+    Try
+      Using p As New Program
+        Dim file = Path.Combine(Program.AppPath, "Log", Format(Date.Today, "yyyyMMdd") & extension)
+        If present Then IO.File.WriteAllText(file, "x") Else IO.File.Delete(file)
+        p.Raise(label, "OnDoubleClick")
+        If present Then
+          Assert.True(Program.PumpUntil(Function() IO.File.Exists(opened), 10))
+          Assert.Equal(file, IO.File.ReadAllText(opened).TrimEnd())
+          Assert.True(IO.File.Exists(IO.File.ReadAllText(opened).TrimEnd()))
+        Else
+          Assert.Equal("沒找到檔案:" & Program.AppPath & "\Log\" & Format(Date.Today, "yyyyMMdd") & extension, p.Ctl(Of Label)("lblMsg").Text)
+        End If
+      End Using
+    Finally
+      Environment.SetEnvironmentVariable("PATH", searchPath)
+    End Try
   End Sub
 
   <Fact>
