@@ -177,8 +177,9 @@ Public Class ServiceTests
         p.Raise(label, "OnDoubleClick")
         If present Then
           Assert.True(Program.PumpUntil(Function() IO.File.Exists(opened), 10))
-          Assert.Equal(file, IO.File.ReadAllText(opened).TrimEnd())
-          Assert.True(IO.File.Exists(IO.File.ReadAllText(opened).TrimEnd()))
+          Dim handed = IO.File.ReadAllText(opened).TrimEnd()
+          Assert.Equal(file, handed)
+          Assert.True(IO.File.Exists(handed))
         Else
           Assert.Equal("沒找到檔案:" & Program.AppPath & "\Log\" & Format(Date.Today, "yyyyMMdd") & extension, p.Ctl(Of Label)("lblMsg").Text)
         End If
