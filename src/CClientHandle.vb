@@ -25,7 +25,8 @@ Public Class CClientHandle
     If mDataPath <> "" Then
       If Not DirExists(mDataPath) Then Directory.CreateDirectory(mDataPath)
     Else
-      mDataPath = App.Path
+      mDataPath = Path.Combine(App.Path, "JKOS")
+      If Not DirExists(mDataPath) Then Directory.CreateDirectory(mDataPath)
     End If
 
     mLogFile = App.Path & "\" & "Log_" & FormatFS(Now, "yyyyMM") & ".log"
@@ -84,9 +85,13 @@ L1:
         Dim st As String, il As String
         Dim ir As StreamReader
         For Each st In Directory.GetFiles(mDataPath)
-          ir = New StreamReader(st, System.Text.Encoding.Default)
-          il = ir.ReadLine
-          ir.Close()
+          Try
+            ir = New StreamReader(st, System.Text.Encoding.Default)
+            il = ir.ReadLine
+            ir.Close()
+          Catch ex As Exception
+            Continue For
+          End Try
           '----------
           If il = "" Then Continue For
 
@@ -123,6 +128,9 @@ L1:
             DoEvents()
           Catch ex As Exception
             WriteLog("寫入資料庫錯誤:" & ex.Message, mErrFile)
+            Directory.CreateDirectory(Path.Combine(mDataPath, "Err"))
+            File.Copy(st, Path.Combine(mDataPath, "Err", Path.GetFileName(st)), True)
+            File.Delete(st)
           End Try
         Next
         tmpCnt.Close()

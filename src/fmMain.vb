@@ -736,8 +736,8 @@ DoWaitJobs_Err:
     ''' </summary>
     Private Function DoMELRITECFile(ByVal psFile As String) As Boolean
         Dim lbIsTimeout As Boolean = False
-        ' The handler logs the error and resumes with the statement after the one that failed. The
-        ' steps that follow still run.
+        ' The handler logs the error and goes on at DoMELRITECFile_end with lbOK still False, so the
+        ' file goes back as .wait.
         On Error GoTo Do_MELRITEC_Run1_GetPO_Err
         Dim lbOK As Boolean = False
         Dim osr As StreamReader
@@ -835,9 +835,8 @@ DoWaitJobs_Err:
         MELRITEC.TEL2 = HJPO.PosOrderDetail.Item(0).AgioCost
 
         '再判斷有無此訂單號, 建立相關PO_I
-        goFC.SQL = "select * from po_h " & _
-              "where orderno = " & QuotStr(MELRITEC.OrderNo, False)
-        lrs = goFC.Execute("", 0)
+        lrs = goFC.Execute("select * from po_h " & _
+              "where orderno = " & QuotStr(MELRITEC.OrderNo, False), 0)
         ' Running an order number again replaces the earlier copy. Its header and all its lines
         ' are deleted before the new ones are written.
         If Not lrs.EOF Then
@@ -916,6 +915,7 @@ DoMELRITECFile_end:
                 lsTmp = lsNoExt & "=>超過時間清除"
             Else
                 ' A file that did not convert goes back as .wait for the once-a-minute retry.
+                If FileExists(lsWaitFile) Then File.Delete(lsWaitFile)
                 File.Move(psFile, lsWaitFile)
                 lsTmp = lsNoExt & "=>Wait"
             End If
@@ -929,7 +929,7 @@ DoMELRITECFile_end:
         Exit Function
 Do_MELRITEC_Run1_GetPO_Err:
         ErrorSave("DoMELRITECFile", "")
-        Resume Next
+        Resume DoMELRITECFile_end
         Return lbOK
         Exit Function
     End Function

@@ -18,7 +18,7 @@ Public Class Program
   Public Reply As String = "cmdOK"
   Private ReadOnly mAnswer As New Windows.Forms.Timer With {.Interval = 100}
 
-  Public Sub New(Optional ByVal gcnt As String = "Data Source=BKSQL.db", Optional ByVal dataPath As String = "Data", Optional ByVal ftpPort As Integer = 0)
+  Public Sub New(Optional ByVal gcnt As String = "Data Source=BKSQL.db", Optional ByVal dataPath As String = ".\Data", Optional ByVal ftpPort As Integer = 0)
     Directory.CreateDirectory(Dir)
     Environment.CurrentDirectory = Dir
     Using cnt As New SqliteConnection("Data Source=BKSQL.db")

@@ -19,7 +19,7 @@ Public Class ServiceTests
                                          End Function)) & "]}"
   End Function
 
-  Private Shared Function Started(Optional ByVal dataPath As String = "Data") As Program
+  Private Shared Function Started(Optional ByVal dataPath As String = ".\Data") As Program
     Dim p As New Program(dataPath:=dataPath)
     p.Click("cmdExec")
     Return p
@@ -76,7 +76,7 @@ Public Class ServiceTests
     Using p = Started()
       File.WriteAllText(Path.Combine(p.Dir, "Data", name & ".txt"), Order(name, "takeout", "143005", "F1|牛肉麵|150|1|150|加蛋|小辣|", "F2|紅茶|50|2|100|||F1"))
       Assert.True(Program.PumpUntil(Function() File.Exists(Path.Combine(DayFolder, name & ".json")), 20))
-      Assert.Contains("DoMELRITECJobs Data/" & name & ".txt", p.Rows())
+      Assert.Contains("DoMELRITECJobs .\Data/" & name & ".txt", p.Rows())
       Assert.Equal({"APP|JH|" & name & "|2022/11/03|||V9||1|2|12345678|C:2|||2022/11/04|14:30:05|王小明|台北市|外帶自取|0912||5|10|250|/ABC|0|||MELRITEC|MELRITEC|S01|ON-7|D3"},
                    p.Query("select * from PO_H"))
       Assert.Equal({"1|F1|牛肉麵|150|1|150|加蛋.小辣|", "2|F2|紅茶|50|2|100||F1"},
@@ -85,6 +85,14 @@ Public Class ServiceTests
       File.WriteAllText(Path.Combine(p.Dir, "Data", name & ".txt"), Order(name, "delivery", "1430", "F3|乾麵|80|1|80||少冰|"))
       Assert.True(Program.PumpUntil(Function() p.Query("select ShipTerm, ShipTime from PO_H").SequenceEqual({"外送|1430"}), 20))
       Assert.Equal({"1|F3|少冰"}, p.Query("select ListNo, ItemCode, Remark from PO_I"))
+
+      ' An order that can't be converted goes back as .wait, also when the same one is already waiting.
+      For Each sent In {1, 2}
+        File.WriteAllText(Path.Combine(p.Dir, "Data", "X" & name & ".txt"), "{""PosOrderDetail"":[],""OnlineOrderDetail"":[],""OrderItems"":[]}")
+        Assert.True(Program.PumpUntil(Function() Directory.GetFiles(Path.Combine(p.Dir, "Data")).Select(AddressOf Path.GetFileName).SequenceEqual({"X" & name & ".wait"}), 20))
+      Next
+      Assert.False(File.Exists(Path.Combine(DayFolder, "X" & name & ".json")))
+      Assert.Equal({name}, p.Query("select OrderNo from PO_H"))
     End Using
   End Sub
 
@@ -96,7 +104,7 @@ Public Class ServiceTests
       File.WriteAllText(Path.Combine(p.Dir, "Data", name & ".wait"), Order(name, "takeout", "143005", "F1|牛肉麵|150|1|150|||"))
       File.WriteAllText(Path.Combine(p.Dir, "Data", "X" & name & ".wait"), Order("X" & name, "takeout", "143005", "F1|牛肉麵|150|1|150|||"))
       Assert.True(Program.PumpUntil(Function() File.Exists(Path.Combine(DayFolder, name & ".json")), 125))
-      Assert.Contains("DoWaitjobs Data/" & name & ".wait", p.Rows())
+      Assert.Contains("DoWaitjobs .\Data/" & name & ".wait", p.Rows())
       Assert.Equal({name}, p.Query("select OrderNo from PO_H"))
       Assert.True(File.Exists(Path.Combine(p.Dir, "Data", "X" & name & ".wait")))
     End Using
