@@ -22,12 +22,8 @@ Public Class CClientHandle
   Public Sub New()
     On Error GoTo L1
     mDataPath = getIni("DataPath")
-    If mDataPath <> "" Then
-      If Not DirExists(mDataPath) Then Directory.CreateDirectory(mDataPath)
-    Else
-      mDataPath = Path.Combine(App.Path, "JKOS")
-      If Not DirExists(mDataPath) Then Directory.CreateDirectory(mDataPath)
-    End If
+    If mDataPath = "" Then mDataPath = Path.Combine(App.Path, "JKOS")
+    If Not DirExists(mDataPath) Then Directory.CreateDirectory(mDataPath)
 
     mLogFile = App.Path & "\" & "Log_" & FormatFS(Now, "yyyyMM") & ".log"
     mErrFile = App.Path & "\" & "Log_" & FormatFS(Now, "yyyyMM") & ".err"

@@ -19,8 +19,8 @@ Public Class ServiceTests
                                          End Function)) & "]}"
   End Function
 
-  Private Shared Function Started(Optional ByVal dataPath As String = ".\Data") As Program
-    Dim p As New Program(dataPath:=dataPath)
+  Private Shared Function Started() As Program
+    Dim p As New Program
     p.Click("cmdExec")
     Return p
   End Function
