@@ -838,17 +838,18 @@ DoWaitJobs_Err:
         lrs = goFC.Execute("select * from po_h " & _
               "where orderno = " & QuotStr(MELRITEC.OrderNo, False), 0)
         ' Running an order number again replaces the earlier copy. Its header and all its lines
-        ' are deleted before the new ones are written.
+        ' are deleted before the new ones are written; the lines go also when an earlier run
+        ' failed before it wrote the header.
         If Not lrs.EOF Then
             WriteLog("此訂單已存在:" & MELRITEC.OrderNo)
             lsTmp = "Delete PO_H Where OrderNo = " & QuotStr(MELRITEC.OrderNo, False)
-            goFC.Execute(lsTmp, 0)
-            lsTmp = "Delete PO_I Where OrderNo = " & QuotStr(MELRITEC.OrderNo, False)
             goFC.Execute(lsTmp, 0)
             lsTmp = "重複轉入訂單號, 舊訂單資料刪除 " & MELRITEC.OrderNo
             WriteLog(lsTmp)
             DoEvents()
         End If
+        lsTmp = "Delete PO_I Where OrderNo = " & QuotStr(MELRITEC.OrderNo, False)
+        goFC.Execute(lsTmp, 0)
 
         '3. 建立訂單明細
         For liLoop1 = 0 To HJPO.OrderItems.Count - 1

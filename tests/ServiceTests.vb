@@ -93,6 +93,13 @@ Public Class ServiceTests
       Next
       Assert.False(File.Exists(Path.Combine(DayFolder, "X" & name & ".json")))
       Assert.Equal({name}, p.Query("select OrderNo from PO_H"))
+
+      ' An order that fails part-way, sent again and then put right, keeps only the lines of the last copy.
+      For Each count In {"""""", """""", "2"}
+        File.WriteAllText(Path.Combine(p.Dir, "Data", "P" & name & ".txt"), Order("P" & name, "takeout", "143005", "F1|牛肉麵|150|1|150|||", "F2|紅茶|50|" & count & "|100|||"))
+        Assert.True(Program.PumpUntil(Function() Directory.GetFiles(Path.Combine(p.Dir, "Data"), "P*").All(Function(f) f.EndsWith(".wait")), 20))
+      Next
+      Assert.Equal({"1|F1", "2|F2"}, p.Query("select ListNo, ItemCode from PO_I where OrderNo = 'P" & name & "' order by ListNo"))
     End Using
   End Sub
 
