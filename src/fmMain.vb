@@ -408,7 +408,7 @@ initForm_Err:
         psPOData = psPOData & liTotCnt
 
         lbOK = True
-FTPDownCartPO_end:
+UBERPO_ParseJSON_end:
         On Error Resume Next
         Return lbOK
         Exit Function
@@ -738,7 +738,7 @@ DoWaitJobs_Err:
         Dim lbIsTimeout As Boolean = False
         ' The handler logs the error and goes on at DoMELRITECFile_end with lbOK still False, so the
         ' file goes back as .wait.
-        On Error GoTo Do_MELRITEC_Run1_GetPO_Err
+        On Error GoTo DoMELRITECFile_Err
         Dim lbOK As Boolean = False
         Dim osr As StreamReader
         Dim lsFile As String
@@ -928,7 +928,7 @@ DoMELRITECFile_end:
         WriteLog("DoMELRITECFile處理: " & lsTmp)
         Return lbOK
         Exit Function
-Do_MELRITEC_Run1_GetPO_Err:
+DoMELRITECFile_Err:
         ErrorSave("DoMELRITECFile", "")
         Resume DoMELRITECFile_end
         Return lbOK
@@ -1078,7 +1078,7 @@ cmdUpdateProg_Click_err:
     End Sub
 
     Private Sub fmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        On Error GoTo ProcessName_Err
+        On Error GoTo fmMain_FormClosing_Err
         Dim lsMsg As String = ""
         Dim lsCaption As String = ""
 
@@ -1088,10 +1088,10 @@ cmdUpdateProg_Click_err:
         If Not frmSure.ShowMsg(lsMsg, "", True) Then
             e.Cancel = True
         End If
-ProcessName_end:
+fmMain_FormClosing_end:
         On Error Resume Next
         Exit Sub
-ProcessName_Err:
+fmMain_FormClosing_Err:
         ErrorProc("ProcessName")
         Resume Next
     End Sub
@@ -1173,11 +1173,11 @@ cmdCheckData_Click_err:
 
     End Function
     Private Sub lblTitle_Click(sender As Object, e As EventArgs) Handles lblTitle.Click
-        On Error GoTo cmdCheckData_Click_err
+        On Error GoTo lblTitle_Click_err
 
         On Error Resume Next
         Exit Sub
-cmdCheckData_Click_err:
+lblTitle_Click_err:
         ErrorProc("cmdCheckData_Click")
         Resume Next
     End Sub
