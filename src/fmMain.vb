@@ -384,8 +384,7 @@ initForm_Err:
                                 lsItemTotPrice = lsTmp
                             End If
                             '菜單:規格, 數量=菜單數量*規格數量, 單價及總價都放0
-                            Dim liTemp2 As Integer = CInt(ValFS(lsQty) * liCnt)
-                            lsQty = CStr(liTemp2)
+                            lsQty = CStr(CInt(ValFS(lsQty) * liCnt))
                             lsSalesPrice = "0"
                             lsItemTotPrice = "0"
                             WriteLog("S2:" & lsGoodsCode & "/" & lsGoodsName & "/Q" & lsQty & "/P" & lsSalesPrice & "/" & lsItemTotPrice)
@@ -446,7 +445,6 @@ writeFG_Err:
         On Error GoTo CheckWorking_Err
         Dim lbQuit As Boolean = False
         Dim larList As List(Of String)
-        Dim lsFile As String
         Dim liLoop As Integer = 0
 
         CheckWorking = False
@@ -455,8 +453,7 @@ LOOP1:
         larList.Clear()
         liLoop = liLoop + 1
         For Each foundFile As String In Directory.GetFiles(mDataPath, "*.work")
-            lsFile = foundFile
-            larList.Add(lsFile)
+            larList.Add(foundFile)
         Next foundFile
         If larList.Count > 0 Then
             Pause(1)
@@ -678,8 +675,7 @@ Timer1_Tick_Err:
         larList = New List(Of String)
         larList.Clear()
         For Each foundFile As String In Directory.GetFiles(mDataPath, "*.txt")
-            lsFile = foundFile
-            larList.Add(lsFile)
+            larList.Add(foundFile)
         Next foundFile
         If larList.Count >= 1 Then
             For Each lsFile In larList
@@ -712,8 +708,7 @@ DoMELRITECJobs_Err:
         larList.Clear()
 
         For Each foundFile As String In Directory.GetFiles(mDataPath, "U*.wait")
-            lsFile = foundFile
-            larList.Add(lsFile)
+            larList.Add(foundFile)
         Next foundFile
         If larList.Count >= 1 Then
             For Each lsFile In larList
